@@ -67,35 +67,32 @@ Public Class TextBoxFTests
 
     <Fact>
     Public Sub Enter_key_moves_to_the_next_box_unless_switched_off()
-        Dim reached As New List(Of Control)
+        Dim nextFocused As New List(Of Boolean)
         ' Tab as a dialog key needs Application.Run's loop, here on a thread of its own.
         Dim loopThread As New Threading.Thread(
             Sub()
-                For Each enterToTab In {True, False}
-                    box.EnterToTab = enterToTab
-                    Dim host As New Form
-                    host.Controls.AddRange({box, other})
-                    Dim timer As New Timer With {.Interval = 500}
-                    Dim ticks As Integer
-                    AddHandler host.Shown, Sub() timer.Start()
-                    AddHandler timer.Tick, Sub()
-                                               ticks += 1
-                                               If ticks = 1 Then
-                                                   box.Focus()
-                                                   SendKeys.Send("{ENTER}")
-                                               Else
-                                                   timer.Stop()
-                                                   reached.Add(host.ActiveControl)
-                                                   host.Controls.Clear()
-                                                   host.Close()
-                                               End If
-                                           End Sub
-                    Application.Run(host)
-                Next
+                Dim host As New Form
+                host.Controls.AddRange({box, other})
+                Dim timer As New Timer With {.Interval = 500}
+                AddHandler host.Shown, Sub() timer.Start()
+                Dim ticks As Integer
+                AddHandler timer.Tick, Sub()
+                                           ticks += 1
+                                           If ticks > 1 Then nextFocused.Add(other.Focused)
+                                           box.EnterToTab = (ticks = 1)
+                                           If ticks = 3 Then
+                                               timer.Stop()
+                                               host.Close()
+                                           Else
+                                               box.Focus()
+                                               SendKeys.Send("{ENTER}")
+                                           End If
+                                       End Sub
+                Application.Run(host)
             End Sub)
         loopThread.Start()
         loopThread.Join()
-        Assert.Equal({other, box}, reached)
+        Assert.Equal({True, False}, nextFocused)
     End Sub
 
     <Fact>
