@@ -134,13 +134,13 @@ Public Class TextBoxFTests
         form = ShowForm(other, box)
         Assert.Equal(0, PixelsOnScreen(Color.Red))
         Focus(box)
-        Assert.True(PixelsOnScreen(Color.Red) > 2 * box.Width)
+        Assert.InRange(PixelsOnScreen(Color.Red), 4 * box.Width, 4 * (box.Width + box.Height))
         Focus(other)
         Assert.Equal(0, PixelsOnScreen(Color.Red))
         box.BorderBehavior = BorderBehaviorEnumModes.Always
         Focus(box)
         Focus(other)
-        Assert.True(PixelsOnScreen(Color.Red) > 2 * box.Width)
+        Assert.InRange(PixelsOnScreen(Color.Red), 4 * box.Width, 4 * (box.Width + box.Height))
     End Sub
 
     <Fact>
