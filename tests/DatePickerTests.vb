@@ -1,5 +1,3 @@
-Imports date_picker
-
 Public Class DatePickerTests
     Implements IDisposable
 

@@ -17,7 +17,7 @@ Public Class TextBoxFTests
         Return CType(provider, ErrorProvider).GetError(box)
     End Function
 
-    ' Pixels of the colour on screen inside the box's bounds.
+    ' Pixels of the colour on screen in and around the box.
     Private Function PixelsOnScreen(color As Color) As Integer
         Pump()
         Dim count As Integer
