@@ -17,6 +17,7 @@ static Display *display;
 static Window window;
 static Pixmap pixmap;
 static GC gc;
+static unsigned int width, height;
 
 /* Mono's own X connection, so that the frame reaches the server after the control's painting
  * and not before it. */
@@ -37,7 +38,7 @@ static Display *open_display(void)
 void *GetDCEx(void *hwnd, void *clip, unsigned int flags)
 {
     Window root, parent, *children;
-    unsigned int count, width, height, border, depth;
+    unsigned int count, border, depth;
     int x, y;
     XGCValues values;
     void *graphics = 0;
@@ -62,11 +63,7 @@ void *GetDCEx(void *hwnd, void *clip, unsigned int flags)
 
 int ReleaseDC(void *hwnd, void *hdc)
 {
-    Window root;
-    unsigned int width, height, border, depth;
-    int x, y;
     GdipDeleteGraphics(hdc);
-    XGetGeometry(display, pixmap, &root, &x, &y, &width, &height, &border, &depth);
     XCopyArea(display, pixmap, window, gc, 0, 0, width, height, 0, 0);
     XFreePixmap(display, pixmap);
     XFreeGC(display, gc);
