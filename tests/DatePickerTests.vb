@@ -69,6 +69,10 @@ Public Class DatePickerTests
         Assert.Equal("خطا در ماه وارد شده", picker.validate_date())
         SetBoxes("1406", "12", "31")
         Assert.Equal("خطا در سال وارد شده", picker.validate_date())
+        SetBoxes("1400", "", "09")
+        picker.change_format(2)
+        picker.cmonth.SelectedIndex = 4
+        Assert.Equal("", picker.validate_date())
     End Sub
 
     <Fact>
@@ -114,5 +118,11 @@ Public Class DatePickerTests
         picker.cyear.Text = "14"
         Focus(other)
         Assert.Equal("1300|01|01", Boxes())
+
+        picker.change_format(2)
+        Focus(picker.cmonth)
+        picker.cmonth.SelectedIndex = 4
+        Focus(other)
+        Assert.Equal("مرداد", picker.cmonth.Text)
     End Sub
 End Class

@@ -12,6 +12,8 @@ Public Class ModuleTests
             Assert.Equal(New Point(area.Width - 303, area.Height - 203), child.Location)
             modTools.MoveToCenterScreen(child)
             Assert.Equal(New Point(area.Width \ 2 - 150, area.Height \ 2 - 100), child.Location)
+            modTools.MoveToRightTopParent(child, parent)
+            Assert.Equal(New Point(588, 90), child.Location)
             modTools.MoveToRightBottomParent(child, parent)
             Assert.Equal(New Point(588, 435), child.Location)
             modTools.MoveToCenterParent(child, parent)

@@ -142,13 +142,15 @@ Public Class date_picker
         End If
     End Sub
     Public Function validate_date() As String
-        ' Val reads only leading digits, so a month name or empty text counts as 0. Day is checked
-        ' first, then month, then year, and only the first failure is returned; an empty string
-        ' means valid.
+        ' Val reads only leading digits, so empty text counts as 0; a month name counts as its
+        ' place in the list. Day is checked first, then month, then year, and only the first
+        ' failure is returned; an empty string means valid.
+        Dim month As Double = Val(cmonth.Text)
+        If Not IsNumeric(cmonth.Text) Then month = cmonth.Items.IndexOf(cmonth.Text) + month_start
         If Val(cday.Text) < day_start Or Val(cday.Text) > day_finish Then
             Return "خطا در روز وارد شده"
 
-        ElseIf Val(cmonth.Text) < month_start Or Val(cmonth.Text) > month_finish Then
+        ElseIf month < month_start Or month > month_finish Then
             Return "خطا در ماه وارد شده"
 
         ElseIf Val(cyear.Text) < year_start Or Val(cyear.Text) > year_finish Then
@@ -204,11 +206,11 @@ Public Class date_picker
 
 
     Private Sub cmonth_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmonth.LostFocus
-        ' A single digit is padded to two; anything longer than two characters, including most
-        ' month names, resets to the first entry.
+        ' A single digit is padded to two; text longer than two characters resets to the first
+        ' entry unless it is in the list, as a month name is.
         If cmonth.Text.Length = 1 Then
             cmonth.Text = "0" & cmonth.Text
-        ElseIf cmonth.Text.Length > 2 Then
+        ElseIf cmonth.Text.Length > 2 And Not cmonth.Items.Contains(cmonth.Text) Then
             cmonth.SelectedIndex = 0
         End If
     End Sub

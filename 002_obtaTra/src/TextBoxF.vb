@@ -299,6 +299,7 @@ Public Class TextBoxF
                 rect = New System.Drawing.Rectangle(2, 2, Me.Width - 4, Me.Height - 4)
                 ControlPaint.DrawBorder(g, rect, clr, ButtonBorderStyle.Solid)
                 m.Result = New IntPtr(1)
+                g.Dispose()
                 ReleaseDC(m.HWnd, hDC)
             End If
         End If
@@ -420,10 +421,10 @@ Public Class TextBoxF
         If _PromptShow = True And Text = _PromptText Then
             Me.ForeColor = PromptForeColor
         Else
-            Me.BackColor = MainBackColor
             Me.ForeColor = CurrentForeColor
-            If _FocusFont IsNot Nothing Then Me.Font = MainFont
         End If
+        Me.BackColor = MainBackColor
+        If _FocusFont IsNot Nothing Then Me.Font = MainFont
 
         ' OnFocus drops the border on Leave; Always keeps it so WndProc keeps drawing it.
         If _Border = True Then
@@ -438,7 +439,7 @@ Public Class TextBoxF
 
     Protected Overrides Sub OnLostFocus(ByVal e As System.EventArgs)
         MyBase.OnLostFocus(e)
-        MyBase.BackColor = System.Drawing.Color.White
+        MyBase.BackColor = MainBackColor
     End Sub
 
     Protected Overrides Sub OnGotFocus(ByVal e As System.EventArgs)
@@ -504,8 +505,8 @@ Public Class TextBoxF
 
         If tmp2.Length <> 0 Then
             ' Setting Text from the result moves the caret to the start; the queued End brings it
-            ' back to the end.
-            SendKeys.Send("{END}")
+            ' back to the end, and goes only to this box while it has focus.
+            If Me.Focused Then SendKeys.Send("{END}")
             Return StrReverse(tmp2)
         Else
             Return StrReverse(str)

@@ -91,7 +91,7 @@ Module modTools
     End Sub
 
     Public Sub MoveToRightTopParent(ByVal oFrmChild As Form, ByVal OfrmParent As Form)
-        oFrmChild.Left = OfrmParent.Width - oFrmChild.Width + (-12)
+        oFrmChild.Left = OfrmParent.Width - oFrmChild.Width + (OfrmParent.Left - 12)
         oFrmChild.Top = OfrmParent.Top + 40
     End Sub
 
@@ -113,20 +113,21 @@ Module modTools
     End Sub
 
     ''' <summary>
-    ''' Busy-waits on Timer (seconds since midnight), keeping a CPU core busy and processing no
-    ''' window messages, so a UI thread freezes for the whole delay. Always returns True.
+    ''' Busy-waits on the Stopwatch clock in seconds, which unlike Timer does not go back to zero at
+    ''' midnight, keeping a CPU core busy and processing no window messages, so a UI thread freezes
+    ''' for the whole delay. Always returns True.
     ''' </summary>
     Public Function Delay(ByVal Second As Double) As Boolean
 
         Dim mStart As Double, StopTime As Double
-        mStart = Microsoft.VisualBasic.DateAndTime.Timer
+        mStart = Diagnostics.Stopwatch.GetTimestamp / Diagnostics.Stopwatch.Frequency
 
         StopTime = mStart + Second
-        Do While DateAndTime.Timer < StopTime
+        Do While Diagnostics.Stopwatch.GetTimestamp / Diagnostics.Stopwatch.Frequency < StopTime
         Loop
 
         Dim myITime As Double
-        myITime = Microsoft.VisualBasic.DateAndTime.Timer - mStart
+        myITime = Diagnostics.Stopwatch.GetTimestamp / Diagnostics.Stopwatch.Frequency - mStart
 
         Delay = True
 
