@@ -10,7 +10,7 @@ Public Class date_picker
     Public year_start As Integer = 1300
     Public year_finish As Integer = 1404
 
-    Private Sub UserControl1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub date_picker_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         cday.Items.Clear()
         cmonth.Items.Clear()
         cyear.Items.Clear()
