@@ -160,12 +160,9 @@ Public Class date_picker
         Return ""
     End Function
     Public Function get_time() As String
-        Dim res As String = ""
-
         ' An invalid entry yields an empty string rather than an error message.
         If validate_date() = "" Then
-            res = cyear.Text & "/" & cmonth.Text & "/" & cday.Text
-            Return res
+            Return cyear.Text & "/" & cmonth.Text & "/" & cday.Text
         End If
 
         Return ""
@@ -179,10 +176,7 @@ Public Class date_picker
         Return pc.GetYear(d) & "/" & pc.GetMonth(d) & "/" & pc.GetDayOfMonth(d)
     End Function
     Public Sub set_now()
-        Dim s() As String = New String(2) {}
-        Dim d As String = ""
-        d = Shamsi_Date()
-        s = d.Split("/")
+        Dim s() As String = Shamsi_Date().Split("/")
         cyear.Text = s(0)
         If s(1).Length = 1 Then
             cmonth.Text = "0" & s(1)

@@ -289,15 +289,13 @@ Public Class TextBoxF
         If (BorderShow And BorderBehavior = BorderBehaviorEnumModes.Always Or _Border) AndAlso (m.Msg = WM_NcPaint Or m.Msg = WM_EraseBkgnd Or m.Msg = WM_Paint) Then
             Dim hDC As IntPtr = GetDCEx(m.HWnd, New IntPtr(1), 33)
             If hDC <> IntPtr.Zero Then
-                Dim clr As System.Drawing.Color
                 Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromHdc(hDC)
-                clr = _BorderColor
                 ' Two nested one-pixel rectangles, inset by 1 and 2, give a border two pixels wide
                 ' inside the control edge.
                 Dim rect As New System.Drawing.Rectangle(1, 1, Me.Width - 2, Me.Height - 2)
-                ControlPaint.DrawBorder(g, rect, clr, ButtonBorderStyle.Solid)
+                ControlPaint.DrawBorder(g, rect, _BorderColor, ButtonBorderStyle.Solid)
                 rect = New System.Drawing.Rectangle(2, 2, Me.Width - 4, Me.Height - 4)
-                ControlPaint.DrawBorder(g, rect, clr, ButtonBorderStyle.Solid)
+                ControlPaint.DrawBorder(g, rect, _BorderColor, ButtonBorderStyle.Solid)
                 m.Result = New IntPtr(1)
                 g.Dispose()
                 ReleaseDC(m.HWnd, hDC)
@@ -446,8 +444,7 @@ Public Class TextBoxF
         MyBase.OnGotFocus(e)
         ' Windows Forms raises GotFocus after Enter, so this colour replaces the FocusBackColor
         ' that OnEnter applied.
-        Dim brush As New System.Drawing.SolidBrush(System.Drawing.ColorTranslator.FromHtml("#FFFFE1"))
-        MyBase.BackColor = brush.Color
+        MyBase.BackColor = System.Drawing.ColorTranslator.FromHtml("#FFFFE1")
     End Sub
 
     Protected Overridable Sub OnLanguageChanged(ByVal e As EventArgs)

@@ -1,17 +1,15 @@
 Module modTools
 
     Public Sub FarsiKeyboard()
-        Dim i As Integer
         ' Flag 1 activates the loaded layout; LanguageMode is updated whatever the call returns.
-        i = LoadKeyboardLayout("00000429", 1)
+        LoadKeyboardLayout("00000429", 1)
         LanguageMode = LanguageEnumModes.Persian
 
 
     End Sub
 
     Public Sub LatinKeyboard()
-        Dim i As Integer
-        i = LoadKeyboardLayout("00000409", 1)
+        LoadKeyboardLayout("00000409", 1)
         LanguageMode = LanguageEnumModes.English
 
     End Sub
@@ -125,9 +123,6 @@ Module modTools
         StopTime = mStart + Second
         Do While Diagnostics.Stopwatch.GetTimestamp / Diagnostics.Stopwatch.Frequency < StopTime
         Loop
-
-        Dim myITime As Double
-        myITime = Diagnostics.Stopwatch.GetTimestamp / Diagnostics.Stopwatch.Frequency - mStart
 
         Delay = True
 
