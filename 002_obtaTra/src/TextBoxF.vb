@@ -402,7 +402,7 @@ Public Class TextBoxF
         If _ErrShow = True Then
             If Me.Required = True And Text = "" Then
                 ' An empty ErrText means the built-in Persian message is shown instead.
-                ErrPrv.SetError(Me, IIf(ErrText = "", "این کنترل نباید خالی باشد ! لطفا دقت کنید", ErrText))
+                ErrPrv.SetError(Me, IIf(ErrText = "", DefaultErrorText, ErrText))
                 _Error = True
             Else
                 ErrPrv.SetError(Me, "")

@@ -8,9 +8,9 @@ Module modComonDefs
     ''' </summary>
     Public Declare Function LoadKeyboardLayout Lib "user32" Alias "LoadKeyboardLayoutA" (ByVal pwszKLID As String, ByVal flags As Integer) As Integer
 
-    Public appPath As String = My.Application.Info.DirectoryPath.ToString.Trim
-    Public appEXEname As String = My.Application.Info.AssemblyName.ToString.Trim
-    Public TempPath As String = My.Computer.FileSystem.SpecialDirectories.Temp.ToString.Trim
+    Public appPath As String = My.Application.Info.DirectoryPath.Trim
+    Public appEXEname As String = My.Application.Info.AssemblyName.Trim
+    Public TempPath As String = My.Computer.FileSystem.SpecialDirectories.Temp.Trim
 
     ''' <summary>
     ''' appPath has no trailing separator, so each folder path adds one and ends with a backslash;
